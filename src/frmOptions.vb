@@ -59,6 +59,9 @@ Friend Class frmOptions
   End Sub
 
   Private Sub lblOK_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblOK.MouseLeave
+    ' Mono re-creates the label's window for a new border, which raises MouseLeave while the
+    ' pointer is still on it; without this, the border toggles forever and clicks are lost.
+    If lblOK.ClientRectangle.Contains(lblOK.PointToClient(MousePosition)) Then Return
     lblOK.BorderStyle = BorderStyle.None
   End Sub
 
@@ -68,6 +71,9 @@ Friend Class frmOptions
   End Sub
 
   Private Sub lblCancel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblCancel.MouseLeave
+    ' Mono re-creates the label's window for a new border, which raises MouseLeave while the
+    ' pointer is still on it; without this, the border toggles forever and clicks are lost.
+    If lblCancel.ClientRectangle.Contains(lblCancel.PointToClient(MousePosition)) Then Return
     lblCancel.BorderStyle = BorderStyle.None
   End Sub
 
@@ -97,9 +103,6 @@ Friend Class frmOptions
 
 #Region "Test Connection"
   Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-    doTestConnection()
-  End Sub
-  Private Sub LinkLabel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkLabel1.Click
     doTestConnection()
   End Sub
 

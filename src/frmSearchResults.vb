@@ -380,7 +380,7 @@ Friend Class frmSearchResults
         End With
     End Sub
 
-    Private Function moOptions_onclick() As Boolean
+    Private Function moOptions_onclick() As Boolean Handles moOptions.onclick
         Dim frmO As frmOptions
         If mbBusy Then Exit Function
         frmO = New frmOptions(moSC)
@@ -391,7 +391,7 @@ Friend Class frmSearchResults
         End If
     End Function
 
-    Private Function moHelp_onclick() As Boolean
+    Private Function moHelp_onclick() As Boolean Handles moHelp.onclick
         Static mbShowingHelp As Boolean
         Dim sPath As String
         Dim frmH As frmHelp

@@ -1,0 +1,2 @@
+Friend Module Environment
+End Module
