@@ -11,6 +11,7 @@ Public Class ServiceFixture
 
     Public Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "ScanStoreWSE.Tests")
     Private ReadOnly moServer As ScanStoreService.ScanStoreServer
+    Private ReadOnly msLogin() As String = {GetSetting("ScanStore", "Login", "UserName"), GetSetting("ScanStore", "Login", "Password")}
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
@@ -27,6 +28,7 @@ Public Class ServiceFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         moServer.Stop()
+        SaveLogin(msLogin(0), msLogin(1)) ' the user's own login, as it was
     End Sub
 End Class
 
@@ -62,22 +64,28 @@ Friend Module UI
         Dim iStep As Integer = 0
         Dim dEnd As Date = Now.AddSeconds(30)
         Dim bBusy As Boolean = False ' a step that pumps messages is not entered again
+        Dim oFailure As Exception = Nothing
         Messages.Clear()
         Using oTimer As New Timer With {.Interval = 100}
             AddHandler oTimer.Tick,
                 Sub()
                     Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
-                    If Now > dEnd Then
+                    If Now > dEnd OrElse oFailure IsNot Nothing Then
                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList() : f.Close() : Next
                     ElseIf Not bBusy AndAlso iStep < oSteps.Length AndAlso oForm IsNot Nothing Then
                         bBusy = True
-                        If oSteps(iStep)(oForm) Then iStep += 1
+                        Try
+                            If oSteps(iStep)(oForm) Then iStep += 1
+                        Catch ex As Exception
+                            oFailure = ex
+                        End Try
                         bBusy = False
                     End If
                 End Sub
             oTimer.Start()
             oModal()
         End Using
+        If oFailure IsNot Nothing Then Throw New Exception("Step " & (iStep + 1) & " failed.", oFailure)
         Return iStep
     End Function
 
@@ -113,8 +121,9 @@ Friend Module UI
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oControl, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>As a click on the link of a LinkLabel.</summary>
+    ''' <summary>As a mouse click on the link of a LinkLabel, which raises Click and then LinkClicked.</summary>
     Public Sub ClickLink(ByVal oLink As LinkLabel)
+        Click(oLink)
         GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oLink, {New LinkLabelLinkClickedEventArgs(oLink.Links(0))})
     End Sub
 
