@@ -87,6 +87,27 @@ Public Class SearchResultsTests
     End Sub
 
     <Fact>
+    Public Sub OptionsOpenFromTheToolbar()
+        Assert.Equal(4, ShowScans("42",
+            Function(f)
+                If Not ShowsResults(f) Then Return False
+                f.BeginInvoke(New Action(Sub() Doc(f).all("Options").click()))
+                Return True
+            End Function,
+            Function(f)
+                If f.Text <> "ScanStore - Options" Then Return False
+                Click(Find(Of LinkLabel)(f, "lblOK"))
+                Return True
+            End Function,
+            AnyMessage(),
+            Function(f)
+                f.Close()
+                Return True
+            End Function))
+        Assert.Equal("These options will be applied the next time a search is performed.", Messages.Single())
+    End Sub
+
+    <Fact>
     Public Sub KeyFilterSwallowsBrowserKeysOnlyInTheBrowser()
         Const WM_KEYDOWN As Integer = &H100
         Const WM_KEYUP As Integer = &H101
