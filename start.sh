@@ -13,6 +13,6 @@ if [ -z "${DISPLAY:-}" ]; then
   matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
 fi
 mono stubs/ScanStoreService/bin/Debug/net48/ScanStoreService.exe </dev/null & service=$!
-trap 'kill $service' EXIT
+trap 'kill $service 2>/dev/null || true' EXIT
 sleep 1
 mono example/bin/Debug/net48/Host.exe "$@"
