@@ -115,8 +115,8 @@ Namespace AxSHDocVw
 
         ''' <summary>Lays out a displayed element and then what it holds, top to bottom; returns the next free y.</summary>
         Private Function AddLines(ByVal oElement As mshtml.HTMLElement, ByVal y As Integer) As Integer
-            Dim oLine As New Line With {.Element = oElement}
             If oElement Is Nothing OrElse Not oElement.Displayed Then Return y
+            Dim oLine As New Line With {.Element = oElement}
             If oElement.Node.Name = "img" Then
                 Dim sFile As String = LocalPath(oElement.Node.GetAttributeValue("src", ""), moDoc.BaseDirectory)
                 If File.Exists(sFile) Then

@@ -139,13 +139,10 @@ Namespace mshtml
             End Get
         End Property
 
-        ''' <summary>False when this element or one that holds it has display none.</summary>
+        ''' <summary>False when this element has display none; the browser skips what it holds too.</summary>
         Friend ReadOnly Property Displayed As Boolean
             Get
-                Dim sDisplay As String = If(mRuntimeStyle.Value("display"), mStyle.Value("display"))
-                If sDisplay = "none" Then Return False
-                Dim oParent As HTMLElement = mDoc.Element(Node.ParentNode)
-                Return oParent Is Nothing OrElse oParent.Displayed
+                Return If(mRuntimeStyle.Value("display"), mStyle.Value("display")) <> "none"
             End Get
         End Property
 
