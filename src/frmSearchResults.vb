@@ -93,7 +93,7 @@ Friend Class frmSearchResults
 
     Private Sub ParseAndDisplayResults()
         Me.Cursor = Cursors.WaitCursor
-        Application.AddMessageFilter(Me) 'why do we have to re-add this every time?
+        Application.AddMessageFilter(Me) 'removed again when the form closes
         Me.NavigateToSummaryDoc()
         Me.Text = "Search results for " & moRec.Fields(ERECORDSFields.Record_Name)
         Me.setDocValue("Constit1", moRec.Fields(ERECORDSFields.Record_Name))
@@ -166,6 +166,7 @@ Friend Class frmSearchResults
             System.Runtime.InteropServices.Marshal.ReleaseComObject(moRec)
             moRec = Nothing
         End If
+        Application.RemoveMessageFilter(Me)
         moSearchResults = Nothing
     End Sub
 
@@ -389,6 +390,7 @@ Friend Class frmSearchResults
         If Not frmO.Canceled Then
             MsgBox("These options will be applied the next time a search is performed.", MsgBoxStyle.Information, Utils.AppTitle)
         End If
+        frmO.Dispose()
     End Function
 
     Private Function moHelp_onclick() As Boolean Handles moHelp.onclick
@@ -406,6 +408,7 @@ Friend Class frmSearchResults
             mbShowingHelp = True
             frmH = New frmHelp(sPath)
             frmH.ShowDialog(Me)
+            frmH.Dispose()
             Kill(sPath)
             mbShowingHelp = False
         End If

@@ -112,11 +112,12 @@ Public Class SearchResultsTests
         Const WM_KEYDOWN As Integer = &H100
         Const WM_KEYUP As Integer = &H101
         Dim oResults As New List(Of Boolean)
+        Dim hBrowser As IntPtr
         ShowScans("42",
             Function(f)
                 If Not ShowsResults(f) Then Return False
                 Dim oFilter As IMessageFilter = CType(f, IMessageFilter)
-                Dim hBrowser As IntPtr = Browser(f).Handle
+                hBrowser = Browser(f).Handle
                 For Each m As Message In {Message.Create(hBrowser, WM_KEYDOWN, New IntPtr(Keys.F5), IntPtr.Zero),
                                           Message.Create(hBrowser, WM_KEYDOWN, New IntPtr(Keys.P), IntPtr.Zero),
                                           Message.Create(hBrowser, WM_KEYDOWN, New IntPtr(Keys.ControlKey), IntPtr.Zero),
@@ -128,7 +129,10 @@ Public Class SearchResultsTests
                 f.Close()
                 Return True
             End Function)
-        Assert.Equal({True, False, False, True, False, False}, oResults.ToArray())
+        ' Once the window has closed, its filter is gone from the application.
+        Dim mClosed As Message = Message.Create(hBrowser, WM_KEYDOWN, New IntPtr(Keys.F5), IntPtr.Zero)
+        oResults.Add(Application.FilterMessage(mClosed))
+        Assert.Equal({True, False, False, True, False, False, False}, oResults.ToArray())
     End Sub
 
     <Fact>
