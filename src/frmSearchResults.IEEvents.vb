@@ -14,8 +14,8 @@ Partial Class frmSearchResults
 
         Private Sub onDocumentComplete(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent)
             Dim oDoc As mshtml.HTMLDocument = CType(CType(sender, AxSHDocVw.AxWebBrowser).Document, mshtml.HTMLDocument)
-            AddHandler oDoc.onmouseover, AddressOf moForm.tollbarOnmouseover
-            AddHandler oDoc.onmouseout, AddressOf moForm.tollbarOnmouseOut
+            AddHandler oDoc.onmouseover, AddressOf moForm.toolbarOnmouseover
+            AddHandler oDoc.onmouseout, AddressOf moForm.toolbarOnmouseout
         End Sub
     End Class
 

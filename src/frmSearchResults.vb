@@ -355,7 +355,7 @@ Friend Class frmSearchResults
     Private WithEvents moOptions As HTMLDivElement
     Private WithEvents moHelp As HTMLDivElement
 
-    Private Sub tollbarOnmouseover()
+    Private Sub toolbarOnmouseover()
         Dim oDivRoot As HTMLDivElement
         Dim oElement As Object = moDoc.parentWindow.event.srcElement
         Select Case LCase(oElement.className)
@@ -371,7 +371,7 @@ Friend Class frmSearchResults
         End Select
     End Sub
 
-    Private Sub tollbarOnmouseOut()
+    Private Sub toolbarOnmouseout()
         Dim oDivRoot As HTMLDivElement
         With moDoc.parentWindow.[event].srcElement
             oDivRoot = CType(moDoc.all.item("toolBarHL"), HTMLDivElement)
