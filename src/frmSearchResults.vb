@@ -160,7 +160,7 @@ Friend Class frmSearchResults
         Me.NavigateBlocked(sPath)
     End Sub
 
-    Private Sub frmWealthPointSummary_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub frmSearchResults_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         On Error Resume Next
         If moRec IsNot Nothing Then
             System.Runtime.InteropServices.Marshal.ReleaseComObject(moRec)
