@@ -112,7 +112,7 @@ Friend Class frmOptions
     ' returns.
     If mbBusy Then Return
 
-    Dim moStore As CScanStore = New CScanStore(moSC)
+    Dim oStore As CScanStore = New CScanStore(moSC)
     Dim sMsg As String = ""
     Dim sError As String = ""
     Dim bOK As Boolean = False
@@ -126,7 +126,7 @@ Friend Class frmOptions
       If Len(txtUser.Text) = 0 OrElse Len(txtPwd.Text) = 0 Then
 
         'Do a ping to make sure that we have a connection to the server
-        If moStore.Ping = True Then
+        If oStore.Ping = True Then
           sMsg = "The " & Utils.AppTitle & " server is online and accepting requests." & vbCrLf & vbCrLf & _
                  "You must provide a user name and password to use this service."
           bOK = True
@@ -139,7 +139,7 @@ Friend Class frmOptions
       End If
       ' A rejected login without an exception leaves sError empty, so only the "Unable to connect"
       ' line is shown.
-      If moStore.CanAuthenticate(txtUser.Text, txtPwd.Text) = True Then
+      If oStore.CanAuthenticate(txtUser.Text, txtPwd.Text) = True Then
         sMsg = "Connection to the " & Utils.AppTitle & " server was successful."
         bOK = True
       End If ' Login
@@ -149,7 +149,7 @@ Friend Class frmOptions
     Finally
       Me.Cursor = Cursors.Default
       mbBusy = False
-      moStore = Nothing
+      oStore = Nothing
     End Try
 
     ' The message box comes after Finally so the wait cursor and busy flag are cleared before the
