@@ -94,7 +94,7 @@ Friend Class frmOptions
   Private Sub frmOptions_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
     If moProps IsNot Nothing Then
       ' The property bag is disposed when the form closes, so it cannot be read afterwards.
-      CType(moProps, IDisposable).Dispose()
+      moProps.Dispose()
       moProps = Nothing
     End If
   End Sub

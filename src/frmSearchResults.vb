@@ -139,12 +139,12 @@ Friend Class frmSearchResults
     ''' </summary>
     Private Sub setDocValue(ByVal sID As String, ByVal sValue As String, Optional ByVal bLink As Boolean = False)
         On Error Resume Next 'invalid value
-        Me.moDoc.all.item(sID).innerText = (sValue)
+        Me.moDoc.all.item(sID).innerText = sValue
         If Len(sValue) > 0 And bLink Then
             With Me.moDoc.all.item(sID)
-                .style.textDecoration = ("underline")
-                .style.cursor = ("hand")
-                .style.color = ("rgb(66,101,126)")
+                .style.textDecoration = "underline"
+                .style.cursor = "hand"
+                .style.color = "rgb(66,101,126)"
             End With
         Else
             If bLink Then Me.moDoc.all.item(sID).style.display = "none"
@@ -183,7 +183,7 @@ Friend Class frmSearchResults
     ''' document is not used.
     ''' </summary>
     Private Sub NavigateBlocked(ByVal s As String)
-        If Me.moDoc IsNot Nothing Then Me.moDoc = Nothing
+        Me.moDoc = Nothing
         mbLoaded = False
         Me.AxWebBrowser1.Navigate2(s)
 
