@@ -65,7 +65,7 @@ Friend Class frmSearchResults
             'load the IE control with the empty document.
             LoadUIDoc()
 
-            'show the busy docment while we do our thing in the background.
+            'show the busy document while we do our thing in the background.
             BuildBusyUI()
 
             ' doSearch shows its own message for no results or an error, so the False branch only
@@ -127,7 +127,7 @@ Friend Class frmSearchResults
             sHide = "block"
         End If
 
-        'set all the viewing options and reporting checkboxes.
+        'swap the current panel and its title with the wait panel.
         oCurrentPanel.style.display = sHide
         Me.moDoc.all.item("PanelTitle").style.display = sHide
         Me.moDoc.all.item("WaitPanel").style.display = sShow
