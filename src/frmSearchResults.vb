@@ -1,8 +1,6 @@
 Imports Eltelix.PIA.RE7.ConstitData
 Imports Eltelix.PIA.RE7.BBInterfaces
-Imports Eltelix.PIA.RE7.BBInterfaces.BBConstants
 Imports ScanStoreWSE.Utils
-Imports ScanStoreWSE.Environment
 Imports mshtml
 Imports System.IO
 Imports System.Text

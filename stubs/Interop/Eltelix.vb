@@ -34,7 +34,4 @@ Namespace Eltelix.PIA.RE7.BBInterfaces
     Public Interface IBBSessionContext
     End Interface
 
-    Public Class BBConstants
-    End Class
-
 End Namespace

@@ -1,2 +1,0 @@
-Friend Module Environment
-End Module
